@@ -1,4 +1,4 @@
-Imports HTCDevice
+Imports HTweakC.HTCDevice
 
 
 ''' <summary>
@@ -916,11 +916,11 @@ Public Class fMain
                     retval = True
                 End If
             Else
-                If btAudio <> HTCDevice.Tweaks.TCBluetooth.BTAudioQuality.None Then
+                If btAudio <> Tweaks.TCBluetooth.BTAudioQuality.None Then
                     If DisplayOnly Then
                         CBText(cb_bluetooth_sound)
                     Else
-                        MyDevice.Bluetooth.AudioQuality = HTCDevice.Tweaks.TCBluetooth.BTAudioQuality.None
+                        MyDevice.Bluetooth.AudioQuality = Tweaks.TCBluetooth.BTAudioQuality.None
                     End If
                     retval = True
                 End If
@@ -1150,7 +1150,7 @@ Public Class fMain
         cb_bluetooth_autosuspend.Checked = MyDevice.Bluetooth.EnableAutoSupend
         df_bluetooth_dname.Text = MyDevice.Bluetooth.DeviceName
 
-        cb_bluetooth_sound.Checked = Not (MyDevice.Bluetooth.AudioQuality = HTCDevice.Tweaks.TCBluetooth.BTAudioQuality.None)
+        cb_bluetooth_sound.Checked = Not (MyDevice.Bluetooth.AudioQuality = Tweaks.TCBluetooth.BTAudioQuality.None)
         cmb_bluetooth_sound.Enabled = cb_bluetooth_sound.Checked
         ' The enum value is used as the combo index, the reverse of the write in
         ' SetChangesToApply.
@@ -1269,8 +1269,8 @@ Public Class fMain
     ''' </summary>
     Private Sub fMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Menüs entfernen | not implemented ' 
-        MainMenu1.MenuItems.Remove(ME_ShortCut)
-        MainMenu1.MenuItems.Remove(ME_Deli1)
+        ME_File.MenuItems.Remove(ME_ShortCut)
+        ME_File.MenuItems.Remove(ME_Deli1)
 
         ' Sprache starten
         Dim strLastLanguage As String = GetSetting("LastLanguage")
