@@ -579,6 +579,7 @@ Public Class Tweaks
         ''' reference. Field order and sizes follow the native SHELLEXECUTEINFO layout and must stay
         ''' as they are.
         ''' </summary>
+        <System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential)> _
         Public Class cSHELLEXECUTEEX
             Public cbSize As Integer
             Public fMask As Integer

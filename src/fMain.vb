@@ -865,8 +865,9 @@ Public Class fMain
                 End If
                 retval = True
             End If
-            ' p_extrom is visible only on the Hermes, so UnlockOld is touched only on that device.
-            If Me.p_extrom.Visible Then
+            ' UnlockOld is touched only on the Hermes, the device that p_extrom is shown on. The panel's
+            ' own Visible can't tell, since it reads False whenever the Security panel is hidden.
+            If MyDevice.ThisDeviceID = Device.HTC_DeviceID.HTC_Hermes Then
                 If Me.MyDevice.ExtRom.UnlockOld <> cb_security_unlockext.Checked Then
                     If DisplayOnly Then
                         CBText(Me.cb_security_unlockext)
@@ -909,7 +910,7 @@ Public Class fMain
             If cb_bluetooth_sound.Checked Then
                 If btAudio <> cmb_bluetooth_sound.SelectedIndex Then
                     If DisplayOnly Then
-                        CBText(cb_bluetooth_sound, " (" & cmb_bluetooth_sound.SelectedValue & ")")
+                        CBText(cb_bluetooth_sound, " (" & cmb_bluetooth_sound.SelectedItem & ")")
                     Else
                         MyDevice.Bluetooth.AudioQuality = cmb_bluetooth_sound.SelectedIndex
                     End If

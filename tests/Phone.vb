@@ -44,4 +44,22 @@ Module Phone
     Public Function State() As String
         Return IO.File.ReadAllText(StatePath)
     End Function
+
+    ''' <summary>The value lines ("V type hex name") that the state file holds under a key.</summary>
+    Public Function Stored(ByVal key As String) As String()
+        Dim result As New List(Of String), inKey As Boolean = False
+        For Each line As String In IO.File.ReadAllLines(StatePath)
+            If line.StartsWith("K ") Then
+                inKey = String.Equals(line.Substring(2), key, StringComparison.OrdinalIgnoreCase)
+            ElseIf inKey AndAlso line.StartsWith("V ") Then
+                result.Add(line)
+            End If
+        Next
+        Return result.ToArray()
+    End Function
+
+    ''' <summary>The line of a DWORD value as the state file holds it.</summary>
+    Public Function DWord(ByVal name As String, ByVal value As Integer) As String
+        Return "V 4 " & BitConverter.ToString(BitConverter.GetBytes(value)).Replace("-", "").ToLower() & " " & name
+    End Function
 End Module

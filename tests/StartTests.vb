@@ -7,6 +7,7 @@ Public Class StartTests
             Assert.StartsWith("Device: HTC Hermes (AKU: 3.3)", form.l_Device.Text)
             Assert.True(form.cb_phone_dtmf.Checked)
             Assert.False(form.cb_systray_battery.Checked)
+            Assert.Equal("My Hermes", form.df_bluetooth_dname.Text)
             Assert.True(form.cb_bluetooth_obex.Checked)
             Assert.Equal(1, form.cmb_bluetooth_state.SelectedIndex)
             Assert.True(form.cb_bluetooth_sound.Checked)

@@ -30,13 +30,14 @@ Public Class syrenixReg
                 Value = Space(valueLength)
                 ' ReDim(n) gives n + 1 elements, so the buffer is one byte longer than
                 ' valueLength.
-                ReDim ReadStringData(valueLength)    'our string is 2 bytes per character, but the \n counts as 2 bytes, so we don't get back the \n that we expect
+                ReDim ReadStringData(valueLength)
                 lResult = RegQueryValueEx(keyhand, ValueName, 0, 1, ReadStringData, valueLength)
                 If lResult = ERROR_SUCCESS Then
                     If ReadStringData IsNot Nothing Then
-                        ' Decodes the whole buffer less 2 bytes. For example, a valueLength of 6
-                        ' gives a 7-byte array and 5 decoded bytes.
-                        Value = System.Text.Encoding.Unicode.GetString(ReadStringData, 0, ReadStringData.Length - 2)
+                        ' Decodes the whole characters of the valueLength bytes read and stops at the
+                        ' terminator, so a value written by WriteString (one zero byte) and one the
+                        ' phone stored (two zero bytes) both read back exactly.
+                        Value = System.Text.Encoding.Unicode.GetString(ReadStringData, 0, (valueLength \ 2) * 2).Split(ControlChars.NullChar)(0)
                         OK = True
                     End If
                     'The return codes do not set if it failed or succeded correctly, 0, is a success, anything else failed
