@@ -48,11 +48,16 @@ static const char *state_path(void)
     return p && *p ? p : "phone.state";
 }
 
+static void free_value(Value *v)
+{
+    free(v->key); free(v->name); free(v->data);
+}
+
 static void clear(void)
 {
     for (int i = 0; i < nkeys; i++) free(keys[i]);
     for (int i = 0; i < nothers; i++) free(others[i]);
-    for (int i = 0; i < nvalues; i++) { free(values[i].key); free(values[i].name); free(values[i].data); }
+    for (int i = 0; i < nvalues; i++) free_value(&values[i]);
     nkeys = nothers = nvalues = bth = resets = 0;
     oem[0] = 0;
 }
@@ -245,10 +250,16 @@ int RegDeleteValueW(int hKey, const char *name)
     if (!key) return ERROR_INVALID_HANDLE;
     Value *v = find_value(key, name);
     if (!v) return ERROR_FILE_NOT_FOUND;
-    free(v->key); free(v->name); free(v->data);
+    free_value(v);
     *v = values[--nvalues];
     save();
     return 0;
+}
+
+/* Whether key is the n-character path, or one of its subkeys. */
+static int at_or_below(const char *key, const char *path, size_t n)
+{
+    return !strncasecmp(key, path, n) && (!key[n] || key[n] == '\\');
 }
 
 /* Deletes the key below hKey with all its subkeys and values. */
@@ -260,13 +271,13 @@ int RegDeleteKeyW(int hKey, const char *subKey)
     size_t n = strlen(path);
     if (!strchr(path, '\\') || find_key(path) < 0) { free(path); return ERROR_FILE_NOT_FOUND; }
     for (int i = nkeys - 1; i >= 0; i--)
-        if (!strncasecmp(keys[i], path, n) && (!keys[i][n] || keys[i][n] == '\\')) {
+        if (at_or_below(keys[i], path, n)) {
             free(keys[i]);
             memmove(&keys[i], &keys[i + 1], (--nkeys - i) * sizeof *keys);
         }
     for (int i = nvalues - 1; i >= 0; i--)
-        if (!strncasecmp(values[i].key, path, n) && (!values[i].key[n] || values[i].key[n] == '\\')) {
-            free(values[i].key); free(values[i].name); free(values[i].data);
+        if (at_or_below(values[i].key, path, n)) {
+            free_value(&values[i]);
             values[i] = values[--nvalues];
         }
     free(path);
