@@ -70,9 +70,8 @@ Public Class Tweaks
                 End Try
 
                 If Ret Then
-                    ' The whole 129-byte buffer is decoded rather than stopping at the first null
-                    ' character.
-                    Dim strReturn As String = System.Text.Encoding.Unicode.GetString(bytPointer, 0, iBufSize)
+                    ' Decodes the whole characters of the buffer and stops at the terminator.
+                    Dim strReturn As String = System.Text.Encoding.Unicode.GetString(bytPointer, 0, (iBufSize \ 2) * 2).Split(ControlChars.NullChar)(0)
                     Return strReturn.ToString
                 Else
                     ' A failed call returns an empty string, not Nothing.

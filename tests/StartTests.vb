@@ -48,6 +48,7 @@ Public Class StartTests
         IO.File.WriteAllText(StatePath, State().Replace("OEM HERM200", "OEM PROD100"))
         Using form As New fMain
             CallOn(form, "GetDeviceInfo")
+            Assert.Equal("PROD100", Tweaks.DCDevice.Device_OemInfo)
             Assert.Equal(HTCDevice.Device.HTC_DeviceID.Unknown, CType(GetField(form, "MyDevice"), HTCDevice.Device).ThisDeviceID)
             Assert.Equal("Device: unkown (AKU: 3.3)", form.l_Device.Text)
         End Using
