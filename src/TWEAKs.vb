@@ -42,10 +42,9 @@ Public Class Tweaks
         Public Shared ReadOnly Property AKU_Version() As String
             Get
                 Dim reg As New TRegistry
-                ' Skips the first character of the Aku string and returns the next three, so
-                ' "abcd" yields "bcd". A missing value gives Nothing and Substring throws. A value
-                ' shorter than four characters also throws.
-                Return reg.RegGetStringValue(TRegistry.HKEY_LOCAL_MACHINE, "System\Versions", "Aku").Substring(1, 3)
+                ' Skips the first character of the Aku string and returns up to the next three, so
+                ' "abcd" yields "bcd". A missing value gives "", and a shorter value what it has.
+                Return Mid(reg.RegGetStringValue(TRegistry.HKEY_LOCAL_MACHINE, "System\Versions", "Aku"), 2, 3)
             End Get
         End Property
 
@@ -557,7 +556,7 @@ Public Class Tweaks
     End Class
 
     Public Class TCPhone
-        <System.Runtime.InteropServices.DllImport("coredll")> _
+        <System.Runtime.InteropServices.DllImport("coredll", SetLastError:=True)> _
         Private Shared Function ShellExecuteEx(ByVal ex As cSHELLEXECUTEEX) As Integer
         End Function
 
@@ -714,13 +713,13 @@ Public Class Tweaks
                     pExInfo.nShow = 0
                     pExInfo.lpFile = FileWPtr
 
-                    ' ShellExecuteEx returns nonzero on success. GetLastError is read right after
-                    ' a failure, before another call can replace the error code.
+                    ' ShellExecuteEx returns nonzero on success. Its error code is the one the runtime
+                    ' kept right after the call, before another call can replace it.
                     If ShellExecuteEx(pExInfo) <> 0 Then
                         ' Cmd & "d" turns "Enable" into "Enabled" and "Disable" into "Disabled".
                         MsgBox("HDSPA " & Cmd & "d!", MsgBoxStyle.Information)
                     Else
-                        MsgBox("Error call SetHSDPA.EXE! (#" & GetLastError() & ")", MsgBoxStyle.Critical, "File Open Error")
+                        MsgBox("Error call SetHSDPA.EXE! (#" & System.Runtime.InteropServices.Marshal.GetLastWin32Error() & ")", MsgBoxStyle.Critical, "File Open Error")
                     End If
                     ' Both buffers are released after the call, whatever its result.
                     LocalFree(FileWPtr)
@@ -867,13 +866,13 @@ Public Class Tweaks
 
             Connections = Reg.RegEnumKeys(TRegistry.HKEY_LOCAL_MACHINE, "Comm\ConnMgr\Providers\{7C4B7A38-5FF7-4bc1-80F6-5DA7870BB1AA}\Connections")
 
-            ' The loop covers all 20 slots without stopping at empty ones. The connection named
-            ' ConName gets AlwaysOn 1 and every other slot gets 0, so a name not in the list
+            ' The loop covers all 20 slots and passes over the empty ones. The connection named
+            ' ConName gets AlwaysOn 1 and every other connection gets 0, so a name not in the list
             ' leaves all of them at 0.
             For iLoop As Integer = 0 To 19
                 If ConName = Connections(iLoop) Then
                     Reg.RegWriteDWordValue(TRegistry.HKEY_LOCAL_MACHINE, "Comm\ConnMgr\Providers\{7C4B7A38-5FF7-4bc1-80F6-5DA7870BB1AA}\Connections\" & Connections(iLoop), "AlwaysOn", 1)
-                Else
+                ElseIf Connections(iLoop) <> "" Then
                     Reg.RegWriteDWordValue(TRegistry.HKEY_LOCAL_MACHINE, "Comm\ConnMgr\Providers\{7C4B7A38-5FF7-4bc1-80F6-5DA7870BB1AA}\Connections\" & Connections(iLoop), "AlwaysOn", 0)
                 End If
             Next

@@ -1224,10 +1224,11 @@ Public Class fMain
         ' depends on this to select index 0.
         If lb_grps_connections.Items.Count = 0 Then cb_gprs_alwayon.Enabled = False
 
-        ' Only a real index selects a list entry and ticks the always-on box.
+        ' Only a real index ticks the always-on box and selects a list entry. The box goes first,
+        ' since ticking it selects entry 0.
         If IsAlwayOnIndex >= 0 Then
-            lb_grps_connections.SelectedIndex = IsAlwayOnIndex
             cb_gprs_alwayon.Checked = True
+            lb_grps_connections.SelectedIndex = IsAlwayOnIndex
         End If
         lb_grps_connections.Enabled = cb_gprs_alwayon.Checked
 

@@ -350,10 +350,11 @@ static char *narrow(const uint16_t *text, int slashes)
     return s;
 }
 
-/* Starts lpFile with lpParameters and waits for it. */
+/* Starts lpFile with lpParameters and waits for it. A failure's code is also left in errno, where
+ * Mono keeps the last error of a call declared with SetLastError. */
 int ShellExecuteEx(SHELLEXECUTEINFO *info)
 {
-    if (!info || !info->lpFile) { last_error = ERROR_INVALID_PARAMETER; return 0; }
+    if (!info || !info->lpFile) { errno = last_error = ERROR_INVALID_PARAMETER; return 0; }
     char *file = narrow(info->lpFile, 1), *params = narrow(info->lpParameters, 0), *argv[64] = { file };
     int argc = 1, status;
     pid_t pid;
@@ -363,7 +364,7 @@ int ShellExecuteEx(SHELLEXECUTEINFO *info)
     if (!rc) waitpid(pid, &status, 0);
     free(file);
     free(params);
-    if (rc) { last_error = rc == ENOENT ? ERROR_FILE_NOT_FOUND : rc == EACCES ? 5 : rc; return 0; }
+    if (rc) { errno = last_error = rc == ENOENT ? ERROR_FILE_NOT_FOUND : rc == EACCES ? 5 : rc; return 0; }
     return 1;
 }
 

@@ -54,4 +54,14 @@ Public Class StartTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub APhoneWithoutAkuStartsWithNoVersion()
+        UsePhone("hermes")
+        Call New Tweaks.TRegistry().RegDeleteValue(Tweaks.TRegistry.HKEY_LOCAL_MACHINE, "System\Versions", "Aku")
+        Using form As New fMain
+            CallOn(form, "GetDeviceInfo")
+            Assert.Equal("Device: HTC Hermes (AKU: )", form.l_Device.Text)
+        End Using
+    End Sub
+
 End Class
