@@ -54,7 +54,7 @@ Public Class JobTests
             Assert.True(CallOn(form, "SetChangesToApply", False))
             Assert.Contains(DWord("EnableDTMFSupport", 0), Stored("HKLM\Drivers\BuiltIn\RIL"))
             Assert.Contains(DWord("0000101a", 1), Stored("HKLM\Security\Policies\Policies"))
-            Assert.Contains("V 1 6e0065007400750069002e0064006c006c0000 DLL", Stored("HKLM\SOFTWARE\Microsoft\Today\Items\""Wireless"""))
+            Assert.Contains("V 1 6e0065007400750069002e0064006c006c000000 DLL", Stored("HKLM\SOFTWARE\Microsoft\Today\Items\""Wireless"""))
             Assert.Equal("Pocket", New Tweaks.TCBluetooth().DeviceName)
             Assert.Contains(DWord("BitPool", 58), Stored("HKLM\Software\Microsoft\Bluetooth\A2DP\Settings"))
             Assert.Contains(DWord("EnableIndicator", 1), Stored("HKCU\ControlPanel\Keybd"))

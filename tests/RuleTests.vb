@@ -85,13 +85,13 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub StringsReadBackExactlyWithEitherTerminator()
+    Public Sub StringsAreWrittenWithTheTwoByteTerminatorAndReadBackExactly()
         UsePhone("hermes")
         Dim bt As New Tweaks.TCBluetooth
         ' The sample holds the name as the phone does, with a two-byte terminator.
         Assert.Equal("My Hermes", bt.DeviceName)
         bt.DeviceName = "Pocket"
-        Assert.Equal({"V 1 50006f0063006b0065007400" & "00 LocalName"}, Stored("HKCU\Software\Microsoft\Bluetooth\Settings"))
+        Assert.Equal({"V 1 50006f0063006b0065007400" & "0000 LocalName"}, Stored("HKCU\Software\Microsoft\Bluetooth\Settings"))
         Assert.Equal("Pocket", bt.DeviceName)
     End Sub
 

@@ -35,24 +35,23 @@ Public Class syrenixReg
                 If lResult = ERROR_SUCCESS Then
                     If ReadStringData IsNot Nothing Then
                         ' Decodes the whole characters of the valueLength bytes read and stops at the
-                        ' terminator, so a value written by WriteString (one zero byte) and one the
-                        ' phone stored (two zero bytes) both read back exactly.
+                        ' terminator, so the text reads back exactly.
                         Value = System.Text.Encoding.Unicode.GetString(ReadStringData, 0, (valueLength \ 2) * 2).Split(ControlChars.NullChar)(0)
                         OK = True
                     End If
-                    'The return codes do not set if it failed or succeded correctly, 0, is a success, anything else failed
-                    'Close the key
-                    Call RegCloseKey(keyhand)
                 End If
             End If
+            'The return codes do not set if it failed or succeded correctly, 0, is a success, anything else failed
+            'Close the key
+            Call RegCloseKey(keyhand)
         End If
         Return OK
     End Function 'READ Registry String
 
     ''' <summary>
     ''' Opens with KEY_SET_VALUE, and creates the key if that fails. Unicode encoding gives 2 bytes
-    ''' per character, and ReDim Preserve to Length adds one zero byte, so "ab" is written as 5
-    ''' bytes.
+    ''' per character, and ReDim Preserve to Length + 1 adds the two-byte terminator, so "ab" is
+    ''' written as 6 bytes.
     ''' </summary>
     Public Shared Function WriteString(ByVal root As Integer, ByVal Path As String, ByVal ValueName As String, ByVal Value As String) As Boolean
         Dim keyhand As Long = 0
@@ -71,17 +70,17 @@ Public Class syrenixReg
         'convert to byte array
         WriteStringData = System.Text.Encoding.Unicode.GetBytes(Value)
 
-        'copy to new array and add an extra byte for null termination
-        ReDim Preserve WriteStringData(WriteStringData.Length)
+        'copy to new array and add two extra bytes for null termination
+        ReDim Preserve WriteStringData(WriteStringData.Length + 1)
 
         'write the string to the registry
         ret = RegSetValueEx(keyhand, ValueName, 0, REG_SZ, WriteStringData, WriteStringData.Length)
-        ' The key is flushed and closed, and True returned, only when the write succeeds.
+        ' The key is flushed, and True returned, only when the write succeeds; it is closed either way.
         If ret = ERROR_SUCCESS Then
             RegFlushKey(keyhand)
-            RegCloseKey(keyhand)
             OK = True
         End If
+        RegCloseKey(keyhand)
         Return OK
     End Function
 
@@ -111,6 +110,8 @@ Public Class syrenixReg
                         OK = True
                     End If
                 End If
+            Else
+                RegCloseKey(keyhand)
             End If
         End If
         Return OK
@@ -143,10 +144,10 @@ Public Class syrenixReg
         If ret = ERROR_SUCCESS Then
             'Flush the key's value to the Registry
             RegFlushKey(keyhand)
-            'Close the key
-            RegCloseKey(keyhand)
             OK = True
         End If
+        'Close the key
+        RegCloseKey(keyhand)
         Return OK
     End Function 'Write DWORD
 
@@ -159,6 +160,7 @@ Public Class syrenixReg
         End If
 
         If RegDeleteValueW(keyhand, ValueName) <> 0 Then
+            RegCloseKey(keyhand)
             Exit Function
         End If
         RegFlushKey(keyhand)
@@ -175,6 +177,7 @@ Public Class syrenixReg
 
         ' DeleteKey is a subkey name under MainPath, not a full path.
         If RegDeleteKeyW(keyhand, DeleteKey) <> 0 Then
+            RegCloseKey(keyhand)
             Exit Function
         End If
         RegFlushKey(keyhand)
