@@ -38,7 +38,7 @@ Public Class HTCDevice
         'Old Devices
         Public Class TCEXT_ROMControl
             Private EXT_ROM_Mount_V1 As New Tweaks.TCEXT_ROM_ShowHermes
-            Private EXT_ROM_Mount_V2 As New Tweaks.TCEXT_ROM_ShowWizazd
+            Private EXT_ROM_Mount_V2 As New Tweaks.TCEXT_ROM_ShowWizard
             Private EXT_ROM_Old As New Tweaks.TCEXT_ROM_Older
 
             Public Property MountExtRom() As Boolean

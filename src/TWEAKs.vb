@@ -479,7 +479,7 @@ Public Class Tweaks
             End Set
         End Property
 
-        Public Property EnableAutoSupend() As Boolean
+        Public Property EnableAutoSuspend() As Boolean
             Get
                 ' Inverted: auto-suspend is on when DisableAutoSuspend is 0.
                 Return Reg.RegCheckDWordValue(TRegistry.HKEY_LOCAL_MACHINE, "SOFTWARE\Microsoft\Bluetooth\sys", "DisableAutoSuspend", 0)
@@ -878,13 +878,13 @@ Public Class Tweaks
             Next
         End Sub
 
-        Public Enum GRPSButtonState As Integer
+        Public Enum GPRSButtonState As Integer
             HideAll = 0
             ShowButton = 1
             ShowButtonAndTimer = 2
         End Enum
 
-        Public Property GRPSAutoAttach() As Boolean
+        Public Property GPRSAutoAttach() As Boolean
             Get
                 ' Inverted: auto-attach is on when NoGPRSAutoAttach is 0.
                 Return Reg.RegCheckDWordValue(TRegistry.HKEY_CURRENT_USER, "ControlPanel\PhoneExtendFunction", "NoGPRSAutoAttach", 0)
@@ -898,27 +898,27 @@ Public Class Tweaks
             End Set
         End Property
 
-        Public Property GPRSButton() As TCConnections.GRPSButtonState
+        Public Property GPRSButton() As TCConnections.GPRSButtonState
             Get
                 ' Flags2 values 0, 8 and 16 map to the three states. Any other value falls out of
                 ' the Select and returns the default, HideAll.
                 Dim rtnValue As Integer = Reg.RegGetDWordValue(TRegistry.HKEY_LOCAL_MACHINE, "ControlPanel\Phone", "Flags2")
                 Select Case rtnValue
                     Case 0
-                        Return GRPSButtonState.HideAll
+                        Return GPRSButtonState.HideAll
                     Case 8
-                        Return GRPSButtonState.ShowButton
+                        Return GPRSButtonState.ShowButton
                     Case 16
-                        Return GRPSButtonState.ShowButtonAndTimer
+                        Return GPRSButtonState.ShowButtonAndTimer
                 End Select
             End Get
-            Set(ByVal Value As TCConnections.GRPSButtonState)
+            Set(ByVal Value As TCConnections.GPRSButtonState)
                 Dim sVal As Integer = 0
-                If Value = GRPSButtonState.HideAll Then
+                If Value = GPRSButtonState.HideAll Then
                     sVal = 0
-                ElseIf Value = GRPSButtonState.ShowButton Then
+                ElseIf Value = GPRSButtonState.ShowButton Then
                     sVal = 8
-                ElseIf Value = GRPSButtonState.ShowButtonAndTimer Then
+                ElseIf Value = GPRSButtonState.ShowButtonAndTimer Then
                     sVal = 16
                 End If
                 ' The whole Flags2 value is replaced, so any other bits it held are lost.
@@ -951,7 +951,7 @@ Public Class Tweaks
 
     End Class
 
-    Public Class TCEXT_ROM_ShowWizazd    'Show External ROM mass storage for GSM Wizard
+    Public Class TCEXT_ROM_ShowWizard    'Show External ROM mass storage for GSM Wizard
         Private Reg As New TRegistry
 
         Public Property MountExtROM() As Boolean

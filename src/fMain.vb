@@ -49,10 +49,7 @@ Public Class fMain
         ' dont use "ls" as Namespace of Language-Files ' 
 
         Public Shared lsDevice As String = "Device"
-        ''' <summary>
-        ''' Language files set this field with the key "lsUnknown", not with the field name.
-        ''' </summary>
-        Public Shared lsUnkown As String = "unkown"
+        Public Shared lsUnknown As String = "unkown"
         ''' <summary>
         ''' Language files set this field with the key "lsUnsupportetID".
         ''' </summary>
@@ -142,8 +139,8 @@ Public Class fMain
     ''' </summary>
     Public Function ReadLanguageFile(ByVal FileName As String) As Boolean
         ' The path comes from the running module because the files sit next to the program.
-        Dim ExcetingPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
-        Dim FullFileName As String = ExcetingPath + "\" + FileName + ".lng"
+        Dim ExecutingPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
+        Dim FullFileName As String = ExecutingPath + "\" + FileName + ".lng"
         If Not IO.File.Exists(FullFileName) Then
             Return False
         End If
@@ -189,7 +186,7 @@ Public Class fMain
                 Return
             End If
             If strArr(0) = "lsUnknown" Then
-                LanguageControl.lsUnkown = strArr(1)
+                LanguageControl.lsUnknown = strArr(1)
                 Return
             End If
             If strArr(0) = "lsUnsupportetID" Then
@@ -464,8 +461,8 @@ Public Class fMain
     ''' </summary>
     Private Sub LoadLanguageMenu()
         Try
-            Dim ExcetingPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
-            Dim dirInfo As New System.IO.DirectoryInfo(ExcetingPath)
+            Dim ExecutingPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
+            Dim dirInfo As New System.IO.DirectoryInfo(ExecutingPath)
             Dim arrFileInfo() As System.IO.FileInfo = dirInfo.GetFiles("*.lng")
 
             For Each fiFileInfo As System.IO.FileInfo In arrFileInfo
@@ -487,8 +484,8 @@ Public Class fMain
     ''' </summary>
     Private Sub SaveSetting(ByVal Name As String, ByVal Value As String)
 
-        Dim ExcetingPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
-        Dim strFileName As String = ExcetingPath + "\HTweakC.ini"
+        Dim ExecutingPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
+        Dim strFileName As String = ExecutingPath + "\HTweakC.ini"
 
         Dim chtList As New ArrayList
         Dim chtNew As New ArrayList
@@ -565,8 +562,8 @@ Public Class fMain
         Dim retVal As String = Nothing
         Dim iniFilename, asLine As String
         Try
-            Dim ExcetingPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
-            iniFilename = ExcetingPath + "\HTweakC.ini"
+            Dim ExecutingPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
+            iniFilename = ExecutingPath + "\HTweakC.ini"
             If IO.File.Exists(iniFilename) = False Then
                 Return Nothing
             End If
@@ -886,11 +883,11 @@ Public Class fMain
                 End If
                 retval = True
             End If
-            If cb_bluetooth_autosuspend.Checked <> MyDevice.Bluetooth.EnableAutoSupend Then
+            If cb_bluetooth_autosuspend.Checked <> MyDevice.Bluetooth.EnableAutoSuspend Then
                 If DisplayOnly Then
                     CBText(Me.cb_bluetooth_autosuspend)
                 Else
-                    MyDevice.Bluetooth.EnableAutoSupend = cb_bluetooth_autosuspend.Checked
+                    MyDevice.Bluetooth.EnableAutoSuspend = cb_bluetooth_autosuspend.Checked
                 End If
                 retval = True
             End If
@@ -927,11 +924,11 @@ Public Class fMain
                 End If
             End If
 
-            If cb_grps_auto.Checked <> MyDevice.Phone.Connections.GRPSAutoAttach Then
+            If cb_grps_auto.Checked <> MyDevice.Phone.Connections.GPRSAutoAttach Then
                 If DisplayOnly Then
                     CBText(Me.cb_grps_auto)
                 Else
-                    MyDevice.Phone.Connections.GRPSAutoAttach = cb_grps_auto.Checked
+                    MyDevice.Phone.Connections.GPRSAutoAttach = cb_grps_auto.Checked
                 End If
                 retval = True
             End If
@@ -1059,8 +1056,8 @@ Public Class fMain
     Private Function LoadSettingsFromFile() As Boolean
         Try
 
-            Dim ExcetingPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
-            Dim iniFileName As String = ExcetingPath + "\HTweakC.ini"
+            Dim ExecutingPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0).FullyQualifiedName)
+            Dim iniFileName As String = ExecutingPath + "\HTweakC.ini"
             If Not IO.File.Exists(iniFileName) Then
                 Return False
             End If
@@ -1127,7 +1124,7 @@ Public Class fMain
             Me.l_Device.Text = LanguageControl.lsDevice & ": " & "HTC Wizard"
         Else
             MyDevice.ThisDeviceID = Device.HTC_DeviceID.Unknown
-            Me.l_Device.Text = LanguageControl.lsDevice & ": " & LanguageControl.lsUnkown
+            Me.l_Device.Text = LanguageControl.lsDevice & ": " & LanguageControl.lsUnknown
         End If
         ' The AKU version is added after the device name in every case.
         Me.l_Device.Text = Me.l_Device.Text & " (AKU: " & Tweaks.DCDevice.AKU_Version & ")"
@@ -1148,7 +1145,7 @@ Public Class fMain
         End If
 
         cb_bluetooth_obex.Checked = MyDevice.Bluetooth.ObexEnable
-        cb_bluetooth_autosuspend.Checked = MyDevice.Bluetooth.EnableAutoSupend
+        cb_bluetooth_autosuspend.Checked = MyDevice.Bluetooth.EnableAutoSuspend
         df_bluetooth_dname.Text = MyDevice.Bluetooth.DeviceName
 
         cb_bluetooth_sound.Checked = Not (MyDevice.Bluetooth.AudioQuality = Tweaks.TCBluetooth.BTAudioQuality.None)
@@ -1232,7 +1229,7 @@ Public Class fMain
         End If
         lb_grps_connections.Enabled = cb_gprs_alwayon.Checked
 
-        cb_grps_auto.Checked = MyDevice.Phone.Connections.GRPSAutoAttach
+        cb_grps_auto.Checked = MyDevice.Phone.Connections.GPRSAutoAttach
         cmb_gprs_button.SelectedIndex = MyDevice.Phone.Connections.GPRSButton
     End Sub
     Private Sub GetSystem()

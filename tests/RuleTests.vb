@@ -10,15 +10,15 @@ Public Class RuleTests
         phone.DisablePhoneSkin = True
         tray.HideBatteryIcon = True
         tray.HideWirelessManIcon = True
-        bt.EnableAutoSupend = True
-        phone.Connections.GRPSAutoAttach = False
+        bt.EnableAutoSuspend = True
+        phone.Connections.GPRSAutoAttach = False
         Assert.Equal({DWord("Enabled", 0)}, Stored("HKLM\Security\Phone\Skin"))
         Assert.Equal({DWord("ShowIcon", 0)}, Stored("HKLM\Services\Power"))
         Assert.Equal({DWord("Keep", 0)}, Stored("HKLM\Services\WirelessMgr"))
         Assert.Equal({DWord("DisableAutoSuspend", 0)}, Stored("HKLM\SOFTWARE\Microsoft\Bluetooth\sys"))
         Assert.Equal({DWord("NoGPRSAutoAttach", 1)}, Stored("HKCU\ControlPanel\PhoneExtendFunction"))
-        Assert.True(phone.DisablePhoneSkin And tray.HideBatteryIcon And tray.HideWirelessManIcon And bt.EnableAutoSupend)
-        Assert.False(phone.Connections.GRPSAutoAttach)
+        Assert.True(phone.DisablePhoneSkin And tray.HideBatteryIcon And tray.HideWirelessManIcon And bt.EnableAutoSuspend)
+        Assert.False(phone.Connections.GPRSAutoAttach)
     End Sub
 
     <Fact>
@@ -58,13 +58,13 @@ Public Class RuleTests
     Public Sub GprsButtonMapsToFlags2AndAnyOtherValueHidesAll()
         UsePhone("hermes")
         Dim conn As New Tweaks.TCConnections
-        For Each button In {Tweaks.TCConnections.GRPSButtonState.ShowButtonAndTimer, Tweaks.TCConnections.GRPSButtonState.HideAll, Tweaks.TCConnections.GRPSButtonState.ShowButton}
+        For Each button In {Tweaks.TCConnections.GPRSButtonState.ShowButtonAndTimer, Tweaks.TCConnections.GPRSButtonState.HideAll, Tweaks.TCConnections.GPRSButtonState.ShowButton}
             conn.GPRSButton = button
             Assert.Equal({DWord("Flags2", Choose(button + 1, 0, 8, 16))}, Stored("HKLM\ControlPanel\Phone"))
             Assert.Equal(button, conn.GPRSButton)
         Next
         Call New Tweaks.TRegistry().RegWriteDWordValue(HKLM, "ControlPanel\Phone", "Flags2", 24)
-        Assert.Equal(Tweaks.TCConnections.GRPSButtonState.HideAll, conn.GPRSButton)
+        Assert.Equal(Tweaks.TCConnections.GPRSButtonState.HideAll, conn.GPRSButton)
     End Sub
 
     <Fact>
