@@ -37,25 +37,25 @@ Public Class HTCDevice
 
         'Old Devices
         Public Class TCEXT_ROMControl
-            Private EXT_ROM_Mount_V1 As New Tweaks.TCEXT_ROM_ShowHermes
-            Private EXT_ROM_Mount_V2 As New Tweaks.TCEXT_ROM_ShowWizard
+            Private EXT_ROM_Mount_Hermes As New Tweaks.TCEXT_ROM_ShowHermes
+            Private EXT_ROM_Mount_Wizard As New Tweaks.TCEXT_ROM_ShowWizard
             Private EXT_ROM_Old As New Tweaks.TCEXT_ROM_Older
 
             Public Property MountExtRom() As Boolean
                 Get
-                    ' Only Wizard uses the V2 mount handler; Hermes and Unknown fall through to
-                    ' V1.
+                    ' Only Wizard uses the Wizard mount handler; Hermes and Unknown fall through to
+                    ' the Hermes one.
                     If DeviceID = HTC_DeviceID.HTC_Wizard Then
-                        Return EXT_ROM_Mount_V2.MountExtROM
+                        Return EXT_ROM_Mount_Wizard.MountExtROM
                     Else
-                        Return EXT_ROM_Mount_V1.MountExtROM
+                        Return EXT_ROM_Mount_Hermes.MountExtROM
                     End If
                 End Get
                 Set(ByVal value As Boolean)
                     If DeviceID = HTC_DeviceID.HTC_Wizard Then
-                        EXT_ROM_Mount_V2.MountExtROM = value
+                        EXT_ROM_Mount_Wizard.MountExtROM = value
                     Else
-                        EXT_ROM_Mount_V1.MountExtROM = value
+                        EXT_ROM_Mount_Hermes.MountExtROM = value
                     End If
                 End Set
             End Property
@@ -84,26 +84,26 @@ Public Class HTCDevice
         End Class
 
         Public Class TCGPSControl
-            Private GPSSettings As New Tweaks.TCGPSSettings_D1
-            Private GPSSettings2 As New Tweaks.TCGPSSettings_D2
+            Private GPSSettingsHermes As New Tweaks.TCGPSSettings_Hermes
+            Private GPSSettingsWizard As New Tweaks.TCGPSSettings_Wizard
 
 #Region "GPS Settings"
             Public Property Enable() As String
                 Get
-                    ' Hermes and Unknown both use the D1 settings; only Wizard uses D2.
+                    ' Hermes and Unknown both use the Hermes settings; only Wizard uses the Wizard ones.
                     If DeviceID = HTC_DeviceID.HTC_Hermes Or DeviceID = HTC_DeviceID.Unknown Then
-                        Return GPSSettings.Enable
+                        Return GPSSettingsHermes.Enable
                     ElseIf DeviceID = HTC_DeviceID.HTC_Wizard Then
-                        Return GPSSettings2.Enable
+                        Return GPSSettingsWizard.Enable
                     Else
                         Return False
                     End If
                 End Get
                 Set(ByVal value As String)
                     If DeviceID = HTC_DeviceID.HTC_Hermes Or DeviceID = HTC_DeviceID.Unknown Then
-                        GPSSettings.Enable = value
+                        GPSSettingsHermes.Enable = value
                     ElseIf DeviceID = HTC_DeviceID.HTC_Wizard Then
-                        GPSSettings2.Enable = value
+                        GPSSettingsWizard.Enable = value
                     End If
                 End Set
             End Property

@@ -366,10 +366,10 @@ Public Class Tweaks
     End Class
 
     ''' <summary>
-    ''' Enable reads only Hide, but it also writes Group, the value TCGPSSettings_D2 reads. Both
+    ''' Enable reads only Hide, but it also writes Group, the value TCGPSSettings_Wizard reads. Both
     ''' classes change the same key and affect each other.
     ''' </summary>
-    Public Class TCGPSSettings_D1
+    Public Class TCGPSSettings_Hermes
         Private Reg As New TRegistry
 
         Public Property Enable() As Boolean
@@ -413,9 +413,9 @@ Public Class Tweaks
     End Class
 
     ''' <summary>
-    ''' Enabled means Group is 2. This key is shared with TCGPSSettings_D1.
+    ''' Enabled means Group is 2. This key is shared with TCGPSSettings_Hermes.
     ''' </summary>
-    Public Class TCGPSSettings_D2
+    Public Class TCGPSSettings_Wizard
         Private Reg As New TRegistry
 
         Public Property Enable() As Boolean
