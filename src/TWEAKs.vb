@@ -71,7 +71,7 @@ Public Class Tweaks
                 If Ret Then
                     ' Decodes the whole characters of the buffer and stops at the terminator.
                     Dim strReturn As String = System.Text.Encoding.Unicode.GetString(bytPointer, 0, (iBufSize \ 2) * 2).Split(ControlChars.NullChar)(0)
-                    Return strReturn.ToString
+                    Return strReturn
                 Else
                     ' A failed call returns an empty string, not Nothing.
                     Return ""
@@ -84,10 +84,10 @@ Public Class Tweaks
         ''' KernelIoControl's own result, nonzero on success.
         ''' </summary>
         Public Function ResetPocketPC() As Integer
-            Dim ioctl As Integer = 0
+            Dim BytesReturned As Integer = 0
             Dim IOCTRL As Integer = 0
             IOCTRL = CTL_CODE(FILE_DEVICE_HAL, 15, METHOD_BUFFERED, FILE_ANY_ACCESS)
-            Return KernelIoControl(IOCTRL, IntPtr.Zero, 0, IntPtr.Zero, 0, ioctl)
+            Return KernelIoControl(IOCTRL, IntPtr.Zero, 0, IntPtr.Zero, 0, BytesReturned)
         End Function
 
     End Class
@@ -227,7 +227,6 @@ Public Class Tweaks
                                            ByVal Key As String, _
                                            ByVal ValueName As String, _
                                            ByVal DefaultValue As String) As Boolean
-            Dim vName As String = ""
             If SYRENIXRegistry.syrenixReg.WriteString(Root, Key, ValueName, DefaultValue) = False Then
                 Return False
             Else
@@ -241,7 +240,6 @@ Public Class Tweaks
                                            ByVal ValueName As String, _
                                            ByVal DefaultValue As Integer) As Boolean
 
-            Dim nValue As Integer = 0
             If SYRENIXRegistry.syrenixReg.WriteDWord(Root, Key, ValueName, DefaultValue) = False Then
                 Return False
             Else

@@ -10,7 +10,6 @@ Public Class syrenixReg
     ''' </summary>
     Public Shared Function ReadString(ByVal root As Integer, ByVal Path As String, ByVal ValueName As String, ByRef Value As String) As Boolean
         Dim keyhand As Long
-        Dim datatype As Long
         Dim lResult As Long
         Dim valueLength As Long
         Dim ReadStringData() As Byte
@@ -21,7 +20,7 @@ Public Class syrenixReg
 
         If lResult = ERROR_SUCCESS Then
             'First read the length of the string
-            lResult = RegQueryValueEx(keyhand, ValueName, 0, 1, Nothing, valueLength)
+            lResult = RegQueryValueEx(keyhand, ValueName, 0, REG_SZ, Nothing, valueLength)
 
             ' The first query passes no buffer, so valueLength comes back as the value's size in
             ' bytes, terminator included.
@@ -31,7 +30,7 @@ Public Class syrenixReg
                 ' ReDim(n) gives n + 1 elements, so the buffer is one byte longer than
                 ' valueLength.
                 ReDim ReadStringData(valueLength)
-                lResult = RegQueryValueEx(keyhand, ValueName, 0, 1, ReadStringData, valueLength)
+                lResult = RegQueryValueEx(keyhand, ValueName, 0, REG_SZ, ReadStringData, valueLength)
                 If lResult = ERROR_SUCCESS Then
                     If ReadStringData IsNot Nothing Then
                         ' Decodes the whole characters of the valueLength bytes read and stops at the
@@ -86,7 +85,6 @@ Public Class syrenixReg
 
     Public Shared Function ReadDWord(ByVal root As Integer, ByVal Path As String, ByVal ValueName As String, ByRef ResultVal As Integer) As Boolean
         Dim keyhand As Long
-        Dim datatype As Long
         Dim lResult As Long
         ' Buffer(4) holds 5 bytes; only the first 4 are offered to the query and read back.
         Dim Buffer(4) As Byte
@@ -99,7 +97,7 @@ Public Class syrenixReg
         'If there is an error the return won't be 0
         If lResult = ERROR_SUCCESS Then
             'Get the key value
-            lResult = RegQueryValueEx(keyhand, ValueName, 0, 4, Buffer, 4)
+            lResult = RegQueryValueEx(keyhand, ValueName, 0, REG_DWORD, Buffer, 4)
 
             If lResult = ERROR_SUCCESS Then
                 ' ResultVal is assigned only after the key closes cleanly, so on any failure the
@@ -155,33 +153,33 @@ Public Class syrenixReg
         Dim keyhand As Long = 0
 
         ' Exit Function returns the default False, so any failing step yields False.
-        If RegOpenKeyEx(root, Path, 0, KEY_ALL_ACCESS, keyhand) <> 0 Then
+        If RegOpenKeyEx(root, Path, 0, KEY_ALL_ACCESS, keyhand) <> ERROR_SUCCESS Then
             Exit Function
         End If
 
-        If RegDeleteValueW(keyhand, ValueName) <> 0 Then
+        If RegDeleteValueW(keyhand, ValueName) <> ERROR_SUCCESS Then
             RegCloseKey(keyhand)
             Exit Function
         End If
         RegFlushKey(keyhand)
         ' A successful delete still returns False if closing the key fails.
-        Return (RegCloseKey(keyhand) = 0)
+        Return (RegCloseKey(keyhand) = ERROR_SUCCESS)
     End Function
 
     Public Shared Function DeleteRegKey(ByVal root As Integer, ByVal MainPath As String, ByVal DeleteKey As String) As Boolean
         Dim keyhand As Long = 0
 
-        If RegOpenKeyEx(root, MainPath, 0, KEY_ALL_ACCESS, keyhand) <> 0 Then
+        If RegOpenKeyEx(root, MainPath, 0, KEY_ALL_ACCESS, keyhand) <> ERROR_SUCCESS Then
             Exit Function
         End If
 
         ' DeleteKey is a subkey name under MainPath, not a full path.
-        If RegDeleteKeyW(keyhand, DeleteKey) <> 0 Then
+        If RegDeleteKeyW(keyhand, DeleteKey) <> ERROR_SUCCESS Then
             RegCloseKey(keyhand)
             Exit Function
         End If
         RegFlushKey(keyhand)
-        Return (RegCloseKey(keyhand) = 0)
+        Return (RegCloseKey(keyhand) = ERROR_SUCCESS)
     End Function
 
     ''' <summary>
@@ -196,7 +194,7 @@ Public Class syrenixReg
         EnumerateSections = New Collection
         ' An access mask of 0 is passed here rather than KEY_READ.
         ret = RegOpenKeyEx(ClassKey, SectionKey, 0, 0, keyhand)
-        If ret = 0 Then
+        If ret = ERROR_SUCCESS Then
             Do
                 key = Space(size)
                 className = Space(sizeClass)
@@ -240,20 +238,17 @@ Public Class syrenixReg
         Dim NewKeyHandle As Integer
         Dim dwDisposition As Integer
         Dim ret As Integer = 0
-        Dim lpdwDisposition As Integer = 0
-        Dim SubKeyrray(SubKey.Length - 1) As Char
-        Dim Value As String
+        Dim SecurityAttributes As Integer = 0
 
         Try
             'Create a new registry key (using RootKey as the parent key)
-            SubKeyrray = SubKey.ToCharArray()
             ' An empty class string and a samDesired of 0 are passed.
-            ret = RegCreateKeyExW(CInt(RootKey), SubKey, 0, String.Empty, 0, 0, lpdwDisposition, NewKeyHandle, dwDisposition)
+            ret = RegCreateKeyExW(CInt(RootKey), SubKey, 0, String.Empty, 0, 0, SecurityAttributes, NewKeyHandle, dwDisposition)
         Catch ex As Exception
             MsgBox("Exception creating key: " & ex.Message)
         End Try
 
-        If ret <> 0 Then CreateNewKey = 0 : Exit Function
+        If ret <> ERROR_SUCCESS Then CreateNewKey = 0 : Exit Function
 
         Return NewKeyHandle 'Success
     End Function
