@@ -859,7 +859,7 @@ Public Class Tweaks
             Return False
         End Function
 
-        Public Sub SetAlwayOnConnections(ByVal ConName As String)
+        Public Sub SetAlwaysOnConnections(ByVal ConName As String)
             Dim Connections() As String
 
             Connections = Reg.RegEnumKeys(TRegistry.HKEY_LOCAL_MACHINE, "Comm\ConnMgr\Providers\{7C4B7A38-5FF7-4bc1-80F6-5DA7870BB1AA}\Connections")

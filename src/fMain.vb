@@ -368,73 +368,73 @@ Public Class fMain
 
             ' Replacing an item can reset the selection, so the index is saved first and restored
             ' afterwards. That also keeps any later comparison with the device value correct.
-            Dim gprsb_1 As Int16 = 0
+            Dim SavedIndex As Int16 = 0
             If strArr(0) = "cmb_gprs_button_1" Then
-                gprsb_1 = cmb_gprs_button.SelectedIndex
+                SavedIndex = cmb_gprs_button.SelectedIndex
                 cmb_gprs_button.Items(0) = strArr(1)
-                cmb_gprs_button.SelectedIndex = gprsb_1
+                cmb_gprs_button.SelectedIndex = SavedIndex
                 Return
             End If
             If strArr(0) = "cmb_gprs_button_2" Then
-                gprsb_1 = cmb_gprs_button.SelectedIndex
+                SavedIndex = cmb_gprs_button.SelectedIndex
                 cmb_gprs_button.Items(1) = strArr(1)
-                cmb_gprs_button.SelectedIndex = gprsb_1
+                cmb_gprs_button.SelectedIndex = SavedIndex
                 Return
             End If
             If strArr(0) = "cmb_gprs_button_3" Then
-                gprsb_1 = cmb_gprs_button.SelectedIndex
+                SavedIndex = cmb_gprs_button.SelectedIndex
                 cmb_gprs_button.Items(2) = strArr(1)
-                cmb_gprs_button.SelectedIndex = gprsb_1
+                cmb_gprs_button.SelectedIndex = SavedIndex
                 Return
             End If
             If strArr(0) = "cmb_bluetooth_sound_1" Then
-                gprsb_1 = cmb_bluetooth_sound.SelectedIndex
+                SavedIndex = cmb_bluetooth_sound.SelectedIndex
                 cmb_bluetooth_sound.Items(0) = strArr(1)
-                cmb_bluetooth_sound.SelectedIndex = gprsb_1
+                cmb_bluetooth_sound.SelectedIndex = SavedIndex
                 Return
             End If
             If strArr(0) = "cmb_bluetooth_sound_2" Then
-                gprsb_1 = cmb_bluetooth_sound.SelectedIndex
+                SavedIndex = cmb_bluetooth_sound.SelectedIndex
                 cmb_bluetooth_sound.Items(1) = strArr(1)
-                cmb_bluetooth_sound.SelectedIndex = gprsb_1
+                cmb_bluetooth_sound.SelectedIndex = SavedIndex
                 Return
             End If
             If strArr(0) = "cmb_bluetooth_sound_3" Then
-                gprsb_1 = cmb_bluetooth_sound.SelectedIndex
+                SavedIndex = cmb_bluetooth_sound.SelectedIndex
                 cmb_bluetooth_sound.Items(2) = strArr(1)
-                cmb_bluetooth_sound.SelectedIndex = gprsb_1
+                cmb_bluetooth_sound.SelectedIndex = SavedIndex
                 Return
             End If
             If strArr(0) = "cmb_bluetooth_sound_4" Then
-                gprsb_1 = cmb_bluetooth_sound.SelectedIndex
+                SavedIndex = cmb_bluetooth_sound.SelectedIndex
                 cmb_bluetooth_sound.Items(3) = strArr(1)
-                cmb_bluetooth_sound.SelectedIndex = gprsb_1
+                cmb_bluetooth_sound.SelectedIndex = SavedIndex
                 Return
             End If
             If strArr(0) = "cmb_bluetooth_state_1" Then
                 ' set to true, because on change the bt-state switch off in selectedindexcahnged !!! ' 
                 IsOnRead = True
-                gprsb_1 = cmb_bluetooth_state.SelectedIndex
+                SavedIndex = cmb_bluetooth_state.SelectedIndex
                 cmb_bluetooth_state.Items(0) = strArr(1)
-                cmb_bluetooth_state.SelectedIndex = gprsb_1
+                cmb_bluetooth_state.SelectedIndex = SavedIndex
                 IsOnRead = False
                 Return
             End If
             If strArr(0) = "cmb_bluetooth_state_2" Then
                 ' set to true, because on change the bt-state switch off in selectedindexcahnged !!! ' 
                 IsOnRead = True
-                gprsb_1 = cmb_bluetooth_state.SelectedIndex
+                SavedIndex = cmb_bluetooth_state.SelectedIndex
                 cmb_bluetooth_state.Items(1) = strArr(1)
-                cmb_bluetooth_state.SelectedIndex = gprsb_1
+                cmb_bluetooth_state.SelectedIndex = SavedIndex
                 IsOnRead = False
                 Return
             End If
             If strArr(0) = "cmb_bluetooth_state_3" Then
                 ' set to true, because on change the bt-state switch off in selectedindexcahnged !!! ' 
                 IsOnRead = True
-                gprsb_1 = cmb_bluetooth_state.SelectedIndex
+                SavedIndex = cmb_bluetooth_state.SelectedIndex
                 cmb_bluetooth_state.Items(2) = strArr(1)
-                cmb_bluetooth_state.SelectedIndex = gprsb_1
+                cmb_bluetooth_state.SelectedIndex = SavedIndex
                 IsOnRead = False
                 Return
             End If
@@ -944,7 +944,7 @@ Public Class fMain
             End If
 
             ' The index of the current always-on connection; it stays below 0 when none is set.
-            Dim IsAlwayOnIndex As Int32
+            Dim IsAlwaysOnIndex As Int32
             ' Twenty empty slots that GetConnections fills with connection names. Unused slots
             ' stay "".
             Dim arrAO(19) As String
@@ -969,10 +969,10 @@ Public Class fMain
             arrAO(18) = ""
             arrAO(19) = ""
 
-            MyDevice.Phone.Connections.GetConnections(IsAlwayOnIndex, arrAO)
+            MyDevice.Phone.Connections.GetConnections(IsAlwaysOnIndex, arrAO)
             ' The list selection is -1 when the always-on box is unchecked, so that case is also
             ' compared against the device index.
-            If IsAlwayOnIndex <> lb_grps_connections.SelectedIndex Then
+            If IsAlwaysOnIndex <> lb_grps_connections.SelectedIndex Then
                 If DisplayOnly = True Then
                     If cb_gprs_alwayon.Checked Then
                         Me.CBText(cb_gprs_alwayon, " (" & lb_grps_connections.Items(lb_grps_connections.SelectedIndex) & ")")
@@ -981,10 +981,10 @@ Public Class fMain
                     End If
                 Else
                     If cb_gprs_alwayon.Checked Then
-                        MyDevice.Phone.Connections.SetAlwayOnConnections(CStr(lb_grps_connections.Items(lb_grps_connections.SelectedIndex)))
+                        MyDevice.Phone.Connections.SetAlwaysOnConnections(CStr(lb_grps_connections.Items(lb_grps_connections.SelectedIndex)))
                     Else
                         ' Sent instead of a connection name when the always-on box is cleared.
-                        MyDevice.Phone.Connections.SetAlwayOnConnections("#SET_ALL_TO_OFF#")
+                        MyDevice.Phone.Connections.SetAlwaysOnConnections("#SET_ALL_TO_OFF#")
                     End If
                 End If
                 retval = True
@@ -1185,7 +1185,7 @@ Public Class fMain
     ''' calling this again would list every entry twice.
     ''' </summary>
     Private Sub GetConnections()
-        Dim IsAlwayOnIndex As Int32
+        Dim IsAlwaysOnIndex As Int32
         Dim arrAO(19) As String
         arrAO(0) = ""
         arrAO(1) = ""
@@ -1208,7 +1208,7 @@ Public Class fMain
         arrAO(18) = ""
         arrAO(19) = ""
 
-        MyDevice.Phone.Connections.GetConnections(IsAlwayOnIndex, arrAO)
+        MyDevice.Phone.Connections.GetConnections(IsAlwaysOnIndex, arrAO)
         ' The first empty slot ends the list. Names after a gap are not shown.
         For Each item As String In arrAO
             If item = "" Then
@@ -1223,9 +1223,9 @@ Public Class fMain
 
         ' Only a real index ticks the always-on box and selects a list entry. The box goes first,
         ' since ticking it selects entry 0.
-        If IsAlwayOnIndex >= 0 Then
+        If IsAlwaysOnIndex >= 0 Then
             cb_gprs_alwayon.Checked = True
-            lb_grps_connections.SelectedIndex = IsAlwayOnIndex
+            lb_grps_connections.SelectedIndex = IsAlwaysOnIndex
         End If
         lb_grps_connections.Enabled = cb_gprs_alwayon.Checked
 
