@@ -1177,7 +1177,7 @@ Public Class fMain
         cb_security_cert.Checked = MyDevice.Security.AllowNonCert
         cb_security_unlockext.Checked = MyDevice.ExtRom.UnlockOld
         cb_security_mountext.Checked = MyDevice.ExtRom.MountExtRom
-        ' This panel's visibility also decides whether SetChangesToApply compares UnlockOld.
+        ' SetChangesToApply compares UnlockOld on the same device check, not on this panel's visibility.
         p_extrom.Visible = (MyDevice.ThisDeviceID = Device.HTC_DeviceID.HTC_Hermes)
     End Sub
     ''' <summary>
